@@ -159,6 +159,7 @@ Public Class FrmSceltaPratica
                 NomeAllegato = System.IO.Path.GetFileName(ObjAllegatoMail.FileName)
 
                 If Not GestMailSoloOutlook Then
+                    System.IO.Directory.CreateDirectory(DirMail & "_file\")
                     ObjAllegatoMail.SaveAsFile(DirMail & "_file\" & NomeAllegato)
                 End If
 

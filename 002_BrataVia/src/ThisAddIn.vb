@@ -228,7 +228,7 @@ Public NotInheritable Class ThisAddIn
     ''' Dispatches on the caption text, not on control identity, so any button with one of these
     ''' captions runs that branch.
     ''' </summary>
-    Private Sub Messages_Click(ByVal Ctrl As Office.CommandBarButton, ByRef CancelDefault As Boolean)
+    Private Sub Messages_Click(ByVal Ctrl As Office.CommandBarButton, ByRef CancelDefault As Boolean) Handles MnuCollegaConPrat.Click, MnuInviaNuovaMail.Click
 
         Select Case Ctrl.Caption()
             Case "Collega con Pratica"

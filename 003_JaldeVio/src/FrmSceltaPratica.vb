@@ -130,7 +130,7 @@ Public Class FrmSceltaPratica
                     Else
                         Sql = Sql & ",0"
                     End If
-                Case Outlook.OlObjectClass.olReport
+                Case Outlook.OlObjectClass.olReport, Outlook.OlObjectClass.olAppointment
                     Sql = "EXECUTE InserisciCorrispondenzaMail " & cmbStudi.SelectedIndex + 1 & ", " & _
                         Fn(NumPrat.ValidateText().ToString(), "Null") & ", " & _
                         Fc(IDMailAllegato.ToString()) & ", " & _
@@ -162,6 +162,7 @@ Public Class FrmSceltaPratica
                     If Not FileAllegato.StartsWith(DirAllegati, StringComparison.OrdinalIgnoreCase) Then
                         Throw New IO.IOException("Nome allegato non valido: " & excAttachement.FileName)
                     End If
+                    IO.Directory.CreateDirectory(DirAllegati)
                     excAttachement.SaveAsFile(FileAllegato)
                 End If
 

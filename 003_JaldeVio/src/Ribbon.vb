@@ -79,3 +79,18 @@ Partial Public Class RibbonRead
         Collega()
     End Sub
 End Class
+
+Partial Public Class RibbonWrite
+
+    Private Sub btnAggA_Click(ByVal sender As System.Object, ByVal e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) Handles btnAggA.Click
+        Dim objApp As New Outlook.Application
+        glbItem = objApp.ActiveInspector.CurrentItem
+        InserisciIndirizzoA(0)
+    End Sub
+
+    Private Sub btnAggCC_Click(ByVal sender As System.Object, ByVal e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) Handles btnAggCC.Click
+        Dim objApp As New Outlook.Application
+        glbItem = objApp.ActiveInspector.CurrentItem
+        InserisciIndirizzoA(1)
+    End Sub
+End Class
