@@ -24,7 +24,7 @@ Partial Class FrmSceltaPratica
     Private Sub InitializeComponent()
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(FrmSceltaPratica))
         Me.Label1 = New System.Windows.Forms.Label
-        Me.NumPrat = New System.Windows.Forms.MaskedTextBox
+        Me.NumPrat = New MaskedTextBoxConvalida
         Me.cmbStudi = New System.Windows.Forms.ComboBox
         Me.Label2 = New System.Windows.Forms.Label
         Me.TxtCommento = New System.Windows.Forms.TextBox
@@ -207,7 +207,7 @@ Partial Class FrmSceltaPratica
 
     End Sub
     Friend WithEvents Label1 As System.Windows.Forms.Label
-    Friend WithEvents NumPrat As System.Windows.Forms.MaskedTextBox
+    Friend WithEvents NumPrat As MaskedTextBoxConvalida
     Friend WithEvents cmbStudi As System.Windows.Forms.ComboBox
     Friend WithEvents Label2 As System.Windows.Forms.Label
     Friend WithEvents TxtCommento As System.Windows.Forms.TextBox
