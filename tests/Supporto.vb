@@ -76,6 +76,7 @@ Public Module Supporto
         Esegui("INSERT INTO AnaPrat (CodStudio, Codice, Stato) VALUES (2, 5, 0)")
         Esegui("INSERT INTO QueryOutlook (CodStudio, RagSoc, Email) VALUES (1, 'Rossi Mario', 'mario@rossi.it'), (1, 'Bianchi Anna', 'anna@bianchi.it')")
         ImpostazioniClassiche(Password)
+        SaveSetting("VelvirexLex", "LogIN", "UltimoStudio", "1")
     End Sub
 
     Public Function DirGestDoc(ByVal studio As Integer) As String
@@ -119,6 +120,11 @@ Public Module Supporto
                              "DTSTART:20261216T090000" & vbCrLf & "CREATED:20261214T080000" & vbCrLf & "END:VEVENT" & vbCrLf & "END:VCALENDAR" & vbCrLf)
         Return f
     End Function
+
+    ''' <summary>Clicks a button or tool-strip button of a form.</summary>
+    Public Sub Clic(ByVal f As Form, ByVal nome As String)
+        CallByName(Campo(f, nome), "PerformClick", CallType.Method)
+    End Sub
 
     ''' <summary>A control of a form by name: a control, or an item of one of its tool strips.</summary>
     Public Function Campo(ByVal f As Form, ByVal nome As String) As Object
