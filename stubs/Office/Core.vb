@@ -9,7 +9,6 @@ Namespace Microsoft.Office.Core
 
     Public Interface IRibbonUI
         Sub Invalidate()
-        Sub InvalidateControl(ByVal ControlID As String)
     End Interface
 
     Public Interface IRibbonControl
@@ -75,7 +74,6 @@ Namespace Microsoft.Office.Core
         Public Property Caption As String = ""
         Public Property Visible As Boolean = True
         Public Property Enabled As Boolean = True
-        Public Property Tag As String = ""
     End Class
 
     Public Class CommandBarPopup

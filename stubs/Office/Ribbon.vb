@@ -10,7 +10,6 @@ Namespace Microsoft.Office.Tools.Ribbon
 
     Public Class RibbonControlId
         Public Property ControlIdType As RibbonControlIdType
-        Public Property OfficeId As String = ""
     End Class
 
     Public Class RibbonUIEventArgs

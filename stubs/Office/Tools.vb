@@ -18,6 +18,8 @@ Namespace Microsoft.Office.Tools
                        ByVal primaryCookie As String, ByVal container As Object, ByVal identifier As String)
         End Sub
 
+        Private ribbons As RibbonBase()
+
         Protected Overridable Function RequestService(ByVal serviceGuid As Guid) As Object
             Return Nothing
         End Function
@@ -27,9 +29,15 @@ Namespace Microsoft.Office.Tools
             Return RequestService(serviceGuid)
         End Function
 
-        ''' <summary>Host: the ribbon designer classes the add-in hands (none here).</summary>
-        Public Overridable Function GetRibbons() As RibbonBase()
+        ''' <summary>The ribbon designer classes of a VSTO 3 or VSTO 4 add-in (none for VSTO 2005 SE).</summary>
+        Protected Overridable Function CreateRibbons() As RibbonBase()
             Return New RibbonBase() {}
+        End Function
+
+        ''' <summary>Host: the add-in's ribbons, created once and made known to the ribbon collections.</summary>
+        Public Function GetRibbons() As RibbonBase()
+            If ribbons Is Nothing Then ribbons = CreateRibbons() : RibbonCollectionBase.Aperti.AddRange(ribbons)
+            Return ribbons
         End Function
 
         Public Overridable Sub OnStartup()
@@ -87,8 +95,6 @@ Namespace Microsoft.Office.Tools.Outlook
     Public Class OutlookAddInBase
         Inherits AddIn
 
-        Private ribbons As RibbonBase()
-
         Protected Sub New(ByVal factory As Factory)
         End Sub
 
@@ -96,9 +102,8 @@ Namespace Microsoft.Office.Tools.Outlook
             Return New RibbonBase() {}
         End Function
 
-        Public Overrides Function GetRibbons() As RibbonBase()
-            If ribbons Is Nothing Then ribbons = CreateRibbonObjects() : RibbonCollectionBase.Aperti.AddRange(ribbons)
-            Return ribbons
+        Protected NotOverridable Overrides Function CreateRibbons() As RibbonBase()
+            Return CreateRibbonObjects()
         End Function
     End Class
 
@@ -106,15 +111,12 @@ Namespace Microsoft.Office.Tools.Outlook
     Public Class OutlookAddIn
         Inherits AddIn
 
-        Private ribbons As RibbonBase()
-
         Protected Overridable Function CreateRibbonObjects() As OfficeRibbon()
             Return New OfficeRibbon() {}
         End Function
 
-        Public Overrides Function GetRibbons() As RibbonBase()
-            If ribbons Is Nothing Then ribbons = CreateRibbonObjects() : RibbonCollectionBase.Aperti.AddRange(ribbons)
-            Return ribbons
+        Protected NotOverridable Overrides Function CreateRibbons() As RibbonBase()
+            Return CreateRibbonObjects()
         End Function
     End Class
 

@@ -200,9 +200,6 @@ Public Class Caricatore
 
         Public Sub Invalidate() Implements Office.IRibbonUI.Invalidate
         End Sub
-
-        Public Sub InvalidateControl(ByVal ControlID As String) Implements Office.IRibbonUI.InvalidateControl
-        End Sub
     End Class
 
     Private Class ControlloRibbon

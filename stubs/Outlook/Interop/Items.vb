@@ -1,6 +1,6 @@
 ' Stand-in for Outlook's items (Microsoft.Office.Interop.Outlook MailItem, ReportItem, AppointmentItem,
 ' Attachments, Attachment). SaveAs writes a real file: olHTML an .htm of the item, olMSG a .msg made
-' with MsgKit, olTXT the text; Attachment.SaveAsFile writes the attachment's bytes; Display() is
+' with MsgKit, any other type the text; Attachment.SaveAsFile writes the attachment's bytes; Display() is
 ' recorded in Application.DisplayedItems.
 Namespace Microsoft.Office.Interop.Outlook
 
@@ -21,7 +21,7 @@ Namespace Microsoft.Office.Interop.Outlook
             Select Case CType(Type, OlSaveAsType)
                 Case OlSaveAsType.olHTML
                     IO.File.WriteAllText(Path, Html(), Text.Encoding.UTF8)
-                Case OlSaveAsType.olMSG, OlSaveAsType.olMSGUnicode
+                Case OlSaveAsType.olMSG
                     Using msg As New MsgKit.Email(New MsgKit.Sender(Mittente(1), Mittente(0)), Subject)
                         Dim m = TryCast(Me, MailItem)
                         If m IsNot Nothing Then
@@ -118,18 +118,6 @@ Namespace Microsoft.Office.Interop.Outlook
         Implements IEnumerable
 
         Private ReadOnly Lista As New List(Of Attachment)
-
-        Public ReadOnly Property Count As Integer
-            Get
-                Return Lista.Count
-            End Get
-        End Property
-
-        Default Public ReadOnly Property Item(ByVal Index As Object) As Attachment
-            Get
-                Return Lista(CInt(Index) - 1)
-            End Get
-        End Property
 
         ''' <summary>Host: adds an attachment with its name and bytes.</summary>
         Public Function Add(ByVal FileName As String, ByVal Content As Byte()) As Attachment

@@ -12,21 +12,11 @@ Namespace Microsoft.Office.Interop.Outlook
 
     Public Enum OlItemType
         olMailItem = 0
-        olAppointmentItem = 1
     End Enum
 
     Public Enum OlSaveAsType
-        olTXT = 0
-        olRTF = 1
-        olTemplate = 2
         olMSG = 3
-        olDoc = 4
         olHTML = 5
-        olVCard = 6
-        olVCal = 7
-        olICal = 8
-        olMSGUnicode = 9
-        olMHTML = 10
     End Enum
 
     Public Enum OlBodyFormat
@@ -37,14 +27,7 @@ Namespace Microsoft.Office.Interop.Outlook
     End Enum
 
     Public Enum OlDefaultFolders
-        olFolderDeletedItems = 3
-        olFolderOutbox = 4
-        olFolderSentMail = 5
-        olFolderInbox = 6
-        olFolderCalendar = 9
-        olFolderContacts = 10
         olFolderTasks = 13
-        olFolderDrafts = 16
     End Enum
 
     Public Class Application
@@ -63,7 +46,6 @@ Namespace Microsoft.Office.Interop.Outlook
         End Function
 
         Public Function CreateItem(ByVal ItemType As OlItemType) As Object
-            If ItemType = OlItemType.olAppointmentItem Then Return New AppointmentItem
             Return New MailItem
         End Function
 
@@ -86,8 +68,6 @@ Namespace Microsoft.Office.Interop.Outlook
 
     ''' <summary>The explorer's selected items, 1-based; Add and Clear are the host's.</summary>
     Public Class Selection
-        Implements IEnumerable
-
         Private ReadOnly Lista As New List(Of Object)
 
         Public ReadOnly Property Count As Integer
@@ -109,10 +89,6 @@ Namespace Microsoft.Office.Interop.Outlook
         Public Sub Clear()
             Lista.Clear()
         End Sub
-
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return Lista.GetEnumerator()
-        End Function
     End Class
 
     Public Class Inspector
