@@ -11,10 +11,11 @@ Friend Module LettoreElementi
         If rapporto IsNot Nothing AndAlso String.Equals(rapporto.ReportType, "delivery-status", StringComparison.OrdinalIgnoreCase) Then
             Return New Ol.ReportItem With {.Subject = m.Subject, .Body = If(m.TextBody, ""), .CreationTime = data}
         End If
-        Dim nomi = Function(l As MimeKit.InternetAddressList) String.Join("; ", l.Mailboxes.Select(Function(x) If(String.IsNullOrEmpty(x.Name), x.Address, x.Name)))
+        Dim nome = Function(x As MimeKit.MailboxAddress) If(String.IsNullOrEmpty(x.Name), x.Address, x.Name)
+        Dim nomi = Function(l As MimeKit.InternetAddressList) String.Join("; ", l.Mailboxes.Select(nome))
         Dim da = m.From.Mailboxes.FirstOrDefault()
         Dim r As New Ol.MailItem With {.Subject = If(m.Subject, ""), .To = nomi(m.To), .CC = nomi(m.Cc), .Sent = True,
-            .SenderName = If(da Is Nothing, "", If(String.IsNullOrEmpty(da.Name), da.Address, da.Name)), .SenderEmailAddress = If(da Is Nothing, "", da.Address),
+            .SenderName = If(da Is Nothing, "", nome(da)), .SenderEmailAddress = If(da Is Nothing, "", da.Address),
             .ReceivedTime = data, .CreationTime = data, .Body = If(m.TextBody, ""), .HTMLBody = If(m.HtmlBody, ""),
             .BodyFormat = If(m.HtmlBody Is Nothing, Ol.OlBodyFormat.olFormatPlain, Ol.OlBodyFormat.olFormatHTML)}
         For Each a In m.Attachments.OfType(Of MimeKit.MimePart)()
