@@ -34,20 +34,23 @@ Public Module Supporto
         Return cn
     End Function
 
+    ''' <summary>The command with its ? parameters set in order.</summary>
+    Private Function Comando(ByVal cn As OdbcConnection, ByVal sql As String, ByVal valori() As Object) As OdbcCommand
+        Dim cmd As New OdbcCommand(sql, cn)
+        For Each v In valori
+            cmd.Parameters.AddWithValue("p", v)
+        Next
+        Return cmd
+    End Function
+
     Public Sub Esegui(ByVal sql As String, ParamArray ByVal valori() As Object)
-        Using cn = Connessione(), cmd As New OdbcCommand(sql, cn)
-            For Each v In valori
-                cmd.Parameters.AddWithValue("p", v)
-            Next
+        Using cn = Connessione(), cmd = Comando(cn, sql, valori)
             cmd.ExecuteNonQuery()
         End Using
     End Sub
 
     Public Function Righe(ByVal sql As String, ParamArray ByVal valori() As Object) As DataTable
-        Using cn = Connessione(), cmd As New OdbcCommand(sql, cn), da As New OdbcDataAdapter(cmd)
-            For Each v In valori
-                cmd.Parameters.AddWithValue("p", v)
-            Next
+        Using cn = Connessione(), cmd = Comando(cn, sql, valori), da As New OdbcDataAdapter(cmd)
             Dim t As New DataTable
             da.Fill(t)
             Return t
