@@ -27,13 +27,19 @@ Public Class ConnessioneTest
 
     <TestCase("002_BrataVia", "COLLEGA")>
     <TestCase("003_JaldeVio", "btnCollega")>
-    Public Sub IParametriClassiciCollegano_LaPasswordErrataDisabilita(ByVal nome As String, ByVal controllo As String)
+    Public Sub IParametriClassiciCollegano_LaPasswordErrataDisabilita_UtenteDBSceglieIlLogin(ByVal nome As String, ByVal controllo As String)
         SaveSetting("VelvirexLex", "LogIN", "UltimoStudio", "2")
         Dim stati As New List(Of String)
         Assert.That(Apri(nome, controllo, Sub(f) stati.Add(Stato(f))), [Is].Empty)
         ImpostazioniClassiche("sbagliata")
         Dim messaggi = Apri(nome, controllo, Sub(f) stati.Add(Stato(f)))
-        Assert.That(stati, [Is].EqualTo({"01 - Studio 1|02 - Studio 2 scelto=1 collega=True conf=no", " scelto=-1 collega=False conf=no"}))
+        Esegui("CREATE USER IF NOT EXISTS 'vlxutente'@'localhost' IDENTIFIED BY 'Utente2026', 'vlxutente'@'127.0.0.1' IDENTIFIED BY 'Utente2026'")
+        Esegui("GRANT SELECT ON " & NomeDB & ".* TO 'vlxutente'@'localhost', 'vlxutente'@'127.0.0.1'")
+        ImpostazioniClassiche("Utente2026")
+        SaveSetting("VelvirexLex", "Percorsi", "UtenteDB", "vlxutente")
+        Assert.That(Apri(nome, controllo, Sub(f) stati.Add(Stato(f))), [Is].Empty)
+        Assert.That(stati, [Is].EqualTo({"01 - Studio 1|02 - Studio 2 scelto=1 collega=True conf=no", " scelto=-1 collega=False conf=no",
+                                          "01 - Studio 1|02 - Studio 2 scelto=1 collega=True conf=no"}))
         Assert.That(messaggi.Single(), Does.Contain("Access denied for user 'sa'"))
     End Sub
 

@@ -94,6 +94,7 @@ Public Module Supporto
         Using k = Registry.CurrentUser.CreateSubKey(Percorsi)
             k.DeleteValue("ConfOutlook", False)
             k.DeleteValue("ConfOutlookUltima", False)
+            k.DeleteValue("UtenteDB", False)
         End Using
     End Sub
 

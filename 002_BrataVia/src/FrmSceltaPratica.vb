@@ -402,7 +402,7 @@ Public Class FrmSceltaPratica
 
             Cn.ConnectionString = "Driver={SQL Server};Server=" & parServer & ";" & _
                     "Database=" & parDatabase & ";" & _
-                    "Persist Security Info=True;PWD=" & parPassword & ";UID=sa"
+                    "Persist Security Info=True;PWD=" & parPassword & ";UID=" & GetSetting("VelvirexLex", "Percorsi", "UtenteDB", "sa")
 
             'Apro la connessione ODBC
             Cn.Open()

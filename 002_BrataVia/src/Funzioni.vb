@@ -168,7 +168,7 @@ Module Funzioni
             ' first.
             If Cn.State = ConnectionState.Open Then Cn.Close()
             Cn.ConnectionString = "Driver={SQL Server};Server=" & parServer & ";Database=" & parDatabase & ";" & _
-                                  "Persist Security Info=True;PWD=" & parPassword & ";UID=sa"
+                                  "Persist Security Info=True;PWD=" & parPassword & ";UID=" & GetSetting("VelvirexLex", "Percorsi", "UtenteDB", "sa")
             Cn.Open()
         Catch ex As Exception
             MsgBox(ex.ToString, MsgBoxStyle.Exclamation)

@@ -56,9 +56,9 @@ Public Class FrmConfigurazione
                         "Database=" & GrdConfig.Rows(e.RowIndex).Cells("Column4").Value & ";" & _
                         "Persist Security Info=True;" & _
                         "PWD=" & GrdConfig.Rows(e.RowIndex).Cells("Column3").Value & ";" & _
-                        "UID=sa"
+                        "UID=" & GetSetting("VelvirexLex", "Percorsi", "UtenteDB", "sa")
                 ' The connection is opened and closed at once, only to check the server, database
-                ' and sa password.
+                ' and password of the UtenteDB login (sa unless set).
                 cnn.Open()
                 cnn.Close()
                 Cursor.Current = Cursors.Default

@@ -403,7 +403,7 @@ Public Class FrmSceltaPratica
                 Cn.Close()
             End If
 
-            Cn.ConnectionString = "Driver={SQL Server};Server=" & parServer & ";Database=" & parDatabase & ";Persist Security Info=True;PWD=" & parPassword & ";UID=sa"
+            Cn.ConnectionString = "Driver={SQL Server};Server=" & parServer & ";Database=" & parDatabase & ";Persist Security Info=True;PWD=" & parPassword & ";UID=" & GetSetting("VelvirexLex", "Percorsi", "UtenteDB", "sa")
             Cn.Open()
 
             d.Connection = Cn

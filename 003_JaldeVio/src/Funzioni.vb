@@ -208,7 +208,7 @@ Module Funzioni
             ' An open OdbcConnection rejects a new ConnectionString, so it is closed first.
             If Cn.State = ConnectionState.Open Then Cn.Close()
 
-            Cn.ConnectionString = "Driver={SQL Server};Server=" & parServer & ";Database=" & parDatabase & ";Persist Security Info=True;PWD=" & parPassword & ";UID=sa"
+            Cn.ConnectionString = "Driver={SQL Server};Server=" & parServer & ";Database=" & parDatabase & ";Persist Security Info=True;PWD=" & parPassword & ";UID=" & GetSetting("VelvirexLex", "Percorsi", "UtenteDB", "sa")
 
 
             Cn.Open()

@@ -52,8 +52,8 @@ CREATE USER IF NOT EXISTS 'sa'@'localhost' IDENTIFIED BY '$PW';
 CREATE USER IF NOT EXISTS 'sa'@'127.0.0.1' IDENTIFIED BY '$PW';
 ALTER USER 'sa'@'localhost' IDENTIFIED BY '$PW';
 ALTER USER 'sa'@'127.0.0.1' IDENTIFIED BY '$PW';
-GRANT ALL PRIVILEGES ON *.* TO 'sa'@'localhost';
-GRANT ALL PRIVILEGES ON *.* TO 'sa'@'127.0.0.1';
+GRANT ALL PRIVILEGES ON *.* TO 'sa'@'localhost' WITH GRANT OPTION;
+GRANT ALL PRIVILEGES ON *.* TO 'sa'@'127.0.0.1' WITH GRANT OPTION;
 SQL
 mariadb --socket="$DATI/sock" -uroot "$DB" < "$REPO/db/schema.sql"
 
