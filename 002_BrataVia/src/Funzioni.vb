@@ -10,12 +10,13 @@ Module Funzioni
     Public glbItem As Object
     ''' <summary>
     ''' Holds one entry of the ConfOutlook list, split on ";". Index 0 is the display text, and
-    ''' indexes 1 to 3 are server, password and database.
+    ''' indexes 1 to 3 are server, password (as FrmConfigurazione.Decifra gives it back) and database.
     ''' </summary>
     Public Class Configurazione
         Public Valori() As String
         Public Sub New(ByVal NewValue As Object)
             Valori = NewValue
+            Valori(2) = FrmConfigurazione.Decifra(Valori(2))
         End Sub
         Public Overrides Function ToString() As String
             Return Valori(0)

@@ -1,4 +1,5 @@
 Imports ADODB
+Imports System.Security.Cryptography
 Public Class FrmConfigurazione
 
     Private Sub SalvaToolStripButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles SalvaToolStripButton.Click
@@ -18,8 +19,8 @@ Public Class FrmConfigurazione
                 While colonna <= 3
                     ' Each row becomes four fields, each followed by ";", so "a;b;c;d;" splits
                     ' back into five items. The fifth, empty item lands in the Test column, which
-                    ' shows "..." anyway.
-                    riga = riga & GrdConfig.Item(colonna, i).Value & ";"
+                    ' shows "..." anyway. The password (column 2) is stored protected by Cifra.
+                    riga = riga & If(colonna = 2, Cifra(GrdConfig.Item(colonna, i).Value), GrdConfig.Item(colonna, i).Value) & ";"
                     colonna = colonna + 1
                 End While
                 vet(i) = riga
@@ -40,6 +41,7 @@ Public Class FrmConfigurazione
         If Not vet Is Nothing Then
             For i = LBound(vet) To UBound(vet)
                 riga = Split(vet(i), ";")
+                riga(2) = Decifra(riga(2))
                 GrdConfig.Rows.Add(riga)
             Next
         End If
@@ -123,4 +125,23 @@ Public Class FrmConfigurazione
             End Try
         End If
     End Sub
+
+    ''' <summary>
+    ''' Protects a configuration's password for the current user (DPAPI) before it goes to the
+    ''' registry. The Base64 text holds no ";", so the row still splits into the same fields.
+    ''' </summary>
+    Public Shared Function Cifra(ByVal Password As String) As String
+        Return Convert.ToBase64String(ProtectedData.Protect(System.Text.Encoding.UTF8.GetBytes(Password & ""), Nothing, DataProtectionScope.CurrentUser))
+    End Function
+
+    ''' <summary>
+    ''' Undoes Cifra. A password saved before it was protected is returned as it is.
+    ''' </summary>
+    Public Shared Function Decifra(ByVal Password As String) As String
+        Try
+            Return System.Text.Encoding.UTF8.GetString(ProtectedData.Unprotect(Convert.FromBase64String(Password), Nothing, DataProtectionScope.CurrentUser))
+        Catch ex As Exception
+            Return Password
+        End Try
+    End Function
 End Class

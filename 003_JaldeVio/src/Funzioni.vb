@@ -453,6 +453,8 @@ Module Funzioni
         Public Valori() As String
         Public Sub New(ByVal NewValue As Object)
             Valori = CType(NewValue, String())
+            ' The password is stored protected by FrmConfigurazione.Cifra.
+            Valori(2) = FrmConfigurazione.Decifra(Valori(2))
         End Sub
 
     End Class
