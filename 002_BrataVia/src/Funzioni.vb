@@ -302,10 +302,10 @@ Module Funzioni
         End If
     End Function
     Public Function Nd(ByVal Campo As Field) As String
-        If IsDBNull(Campo) Then
+        If IsDBNull(Campo.Value) Then
             Nd = ""
         Else
-            Nd = Format(Campo, "dd/mm/yyyy")
+            Nd = Format(Campo.Value, "dd/MM/yyyy")
         End If
     End Function
     Public Function NBool(ByVal Campo As Object) As Boolean
@@ -362,7 +362,7 @@ Module Funzioni
                 Next
                 Frase = Frase & Where
             Case SqlWriteOpe.SqlDelete
-                Frase = "DELETE * FROM " & Tabella
+                Frase = "DELETE FROM " & Tabella
                 Where = ""
                 For i = DaQua - 1 To 1 Step -1
                     If Where = "" Then

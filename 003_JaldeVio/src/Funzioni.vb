@@ -362,10 +362,10 @@ Module Funzioni
 
 
     Public Function Nd(ByVal Campo As ADODB.Field) As String
-        If IsDBNull(Campo) Then
+        If IsDBNull(Campo.Value) Then
             Return ""
         Else
-            Return Format(Campo, "dd/MM/yyyy")
+            Return Format(Campo.Value, "dd/MM/yyyy")
         End If
     End Function
 
@@ -423,7 +423,7 @@ Module Funzioni
                 Exit Select
 
             Case SqlWriteOpe.SqlDelete
-                SqlWrite = "DELETE * FROM " & Tabella
+                SqlWrite = "DELETE FROM " & Tabella
                 df = ""
                 For i = Offset - 1 To 1 Step -1
                     If df = "" Then
