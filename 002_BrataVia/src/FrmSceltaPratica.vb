@@ -182,6 +182,7 @@ Public Class FrmSceltaPratica
             MsgBox("Mail collegata correttamente", MsgBoxStyle.Information)
             Me.Close()
         Catch Ex As Exception
+            If RN IsNot Nothing AndAlso Not RN.IsClosed Then RN.Close()
             MsgBox(Ex.Message, MsgBoxStyle.Critical)
         End Try
     End Sub

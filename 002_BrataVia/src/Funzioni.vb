@@ -187,16 +187,19 @@ Module Funzioni
         Sql = "SELECT CondividiRubrica FROM ParaGenerali"
         Com.CommandText = Sql
         rs = Com.ExecuteReader
-        ' The first row is read before the loop because the Do body runs once before Read is
-        ' tested again. This means the table must hold at least one row.
-        rs.Read()
-        RubricaCondivisa = True
-        Do
-            If Trim(Nn(rs("CondividiRubrica"))) = "" Then
-                RubricaCondivisa = False
-            End If
-        Loop While rs.Read
-        rs.Close()
+        Try
+            ' The first row is read before the loop because the Do body runs once before Read is
+            ' tested again. This means the table must hold at least one row.
+            rs.Read()
+            RubricaCondivisa = True
+            Do
+                If Trim(Nn(rs("CondividiRubrica"))) = "" Then
+                    RubricaCondivisa = False
+                End If
+            Loop While rs.Read
+        Finally
+            rs.Close()
+        End Try
     End Function
 
     ''' <summary>

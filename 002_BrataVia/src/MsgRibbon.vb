@@ -38,7 +38,13 @@ Public Class MsgRibbon
         ' These buttons act on the item open in the active inspector, not on the explorer
         ' selection. ActiveInspector is Nothing when no item window is open.
         glbItem = Insp.CurrentItem
-        Collega()
+        ' As from the explorer menu, only a mail or a delivery report is linked.
+        Select Case glbItem.Class
+            Case Outlook.OlObjectClass.olMail, Outlook.OlObjectClass.olReport
+                Collega()
+            Case Else
+                MsgBox("L'oggetto selezionato non è di un tipo collegabile con VelvirexLex", MsgBoxStyle.Exclamation, "VelvirexLex: componente aggiuntivo per outlook 2007")
+        End Select
     End Sub
 
     Public Sub InsMailAddress(ByVal control As Office.IRibbonControl)

@@ -190,11 +190,12 @@ Public NotInheritable Class ThisAddIn
 
     ''' <summary>
     ''' Adds a popup with two buttons at the end of the active explorer's menu bar. If
-    ''' ActiveExplorer returns Nothing, these calls throw.
+    ''' ActiveExplorer returns Nothing, no menu is added.
     ''' </summary>
     Private Sub BuildTopMenu()
         Dim objApp As New Outlook.Application
         Dim objExp As Outlook.Explorer = objApp.ActiveExplorer
+        If objExp Is Nothing Then Exit Sub
         Dim objNspc As Outlook.NameSpace = objApp.ActiveExplorer.Session
         Dim objSessionFolder As Outlook.MAPIFolder = objNspc.GetDefaultFolder(Outlook.OlDefaultFolders.olFolderTasks)
 
@@ -267,9 +268,9 @@ Public NotInheritable Class ThisAddIn
                             Exit Sub
                     End Select
                 Catch ex As Exception
-                    ' Any exception from the selection or from Collega shows this same
+                    ' Any exception from the selection or from Collega is shown with its own
                     ' message.
-                    MsgBox("ERRORE! L'oggetto selezionato non è di un tipo collegabile con VelvirexLex", MsgBoxStyle.Exclamation, "VelvirexLex: componente aggiuntivo per outlook 2007")
+                    MsgBox("ERRORE! " & ex.Message, MsgBoxStyle.Exclamation, "VelvirexLex: componente aggiuntivo per outlook 2007")
                 End Try
             Case "Invia nuova mail a contatto Rubrica"
                 ' The new mail comes from the host Application, not from a new

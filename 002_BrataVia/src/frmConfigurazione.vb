@@ -110,7 +110,7 @@ Public Class FrmConfigurazione
                 Dim str As String()
                 Using sr As New System.IO.StreamReader(openFileDialog1.FileName)
                     ' Importing replaces the grid's rows. Nothing reaches the registry until Salva
-                    ' is clicked, and read errors are silently ignored.
+                    ' is clicked; on a read error the grid shows the saved configurations again.
                     GrdConfig.Rows.Clear()
                     Do
                         line = sr.ReadLine()
@@ -122,6 +122,9 @@ Public Class FrmConfigurazione
                     sr.Close()
                 End Using
             Catch ex As Exception
+                GrdConfig.Rows.Clear()
+                FrmConfigurazione_Load(Me, EventArgs.Empty)
+                MsgBox(ex.Message, vbExclamation)
             End Try
         End If
     End Sub
