@@ -3,8 +3,8 @@ Imports Microsoft.Office.Interop
 Public Class FrmSceltaPratica
 
     Private Sub Collega()
+        Dim Rs As OdbcDataReader
         Try
-            Dim Rs As OdbcDataReader
             Dim d As New OdbcCommand
 
             Dim Sql As String
@@ -186,6 +186,7 @@ Public Class FrmSceltaPratica
             Exit Sub
 
         Catch ex As Exception
+            If Rs IsNot Nothing AndAlso Not Rs.IsClosed Then Rs.Close()
             MsgBox(ex.Message, MsgBoxStyle.Critical)
             Exit Sub
         End Try

@@ -233,16 +233,19 @@ Module Funzioni
         Cmd.Connection = Cn
         Cmd.CommandText = "SELECT CondividiRubrica FROM ParaGenerali"
         Rec = Cmd.ExecuteReader
-        Rec.Read()
+        Try
+            Rec.Read()
 
-        RubricaCondivisa = True
-        Do
-            If Trim(Nn(Rec("CondividiRubrica"))) = "" Then
-                RubricaCondivisa = False
-            End If
-        Loop While Rec.Read = True
+            RubricaCondivisa = True
+            Do
+                If Trim(Nn(Rec("CondividiRubrica"))) = "" Then
+                    RubricaCondivisa = False
+                End If
+            Loop While Rec.Read = True
 
-        Rec.Close()
+        Finally
+            Rec.Close()
+        End Try
 
     End Function
 

@@ -58,9 +58,9 @@ Partial Public Class RibbonGeneral
 
             End Select
         Catch ex As Exception
-            ' Any exception in this block ends up here with the same message. That includes one
+            ' Any exception in this block ends up here with its own message. That includes one
             ' from a Nothing ActiveExplorer or one thrown inside Collega.
-            MsgBox("ERRORE! L'oggetto selezionato non è di un tipo collegabile con VelvirexLex", vbExclamation, "VelvirexLex: componente aggiuntivo per outlook 2013")
+            MsgBox("ERRORE! " & ex.Message, vbExclamation, "VelvirexLex: componente aggiuntivo per outlook 2013")
         End Try
     End Sub
 End Class
