@@ -174,9 +174,9 @@ Public Class RibbonGeneral
             End Select
 
         Catch ex As Exception
-            ' Any exception inside the Try shows this same message, including one raised by
-            ' Collega itself.
-            MsgBox("ERRORE! L'oggetto selezionato non è di un tipo collegabile con VelvirexLex", vbExclamation, "VelvirexLex: componente aggiuntivo per outlook 2013")
+            ' Any exception inside the Try, including one raised by Collega itself, is shown
+            ' with its own message.
+            MsgBox("ERRORE! " & ex.Message, vbExclamation, "VelvirexLex: componente aggiuntivo per outlook 2013")
         End Try
 
 
