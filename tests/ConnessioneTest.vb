@@ -33,7 +33,7 @@ Public Class ConnessioneTest
         Assert.That(Apri(nome, controllo, Sub(f) stati.Add(Stato(f))), [Is].Empty)
         ImpostazioniClassiche("sbagliata")
         Dim messaggi = Apri(nome, controllo, Sub(f) stati.Add(Stato(f)))
-        Esegui("CREATE USER IF NOT EXISTS 'vlxutente'@'localhost' IDENTIFIED BY 'Utente2026', 'vlxutente'@'127.0.0.1' IDENTIFIED BY 'Utente2026'")
+        Esegui("CREATE OR REPLACE USER 'vlxutente'@'localhost' IDENTIFIED BY 'Utente2026', 'vlxutente'@'127.0.0.1' IDENTIFIED BY 'Utente2026'")
         Esegui("GRANT SELECT ON " & NomeDB & ".* TO 'vlxutente'@'localhost', 'vlxutente'@'127.0.0.1'")
         ImpostazioniClassiche("Utente2026")
         SaveSetting("VelvirexLex", "Percorsi", "UtenteDB", "vlxutente")
