@@ -5,14 +5,14 @@ Public Class FrmSceltaPratica
     Private Sub Collega()
         Dim Rs As OdbcDataReader
         Try
-            Dim d As New OdbcCommand
+            Dim Cmd As New OdbcCommand
 
             Dim Sql As String
             Dim IDMail As String
-            Dim IDMailAllegato As Guid
+            Dim GuidMail As Guid
             Dim DirMail As String
 
-            IDMailAllegato = Guid.NewGuid
+            GuidMail = Guid.NewGuid
             If cmbStudi.SelectedIndex = -1 Then
                 MsgBox("Scegliere lo studio a cui fare riferimento!", MsgBoxStyle.Exclamation)
                 Exit Sub
@@ -24,9 +24,9 @@ Public Class FrmSceltaPratica
 
             'Deve controllare se la pratica selezionata è aperta
             Sql = "SELECT Stato FROM AnaPrat WHERE CodStudio=" & cmbStudi.SelectedIndex + 1 & " AND Codice=" & Fn(NumPrat.ValidateText().ToString(), "Null")
-            d.Connection = Cn
-            d.CommandText = Sql
-            Rs = d.ExecuteReader()
+            Cmd.Connection = Cn
+            Cmd.CommandText = Sql
+            Rs = Cmd.ExecuteReader()
 
             Rs.Read()
 
@@ -56,9 +56,9 @@ Public Class FrmSceltaPratica
 
 
             Sql = "SELECT DirGestDoc, GestMailSoloOutlook FROM ParaGenerali WHERE CodStudio=" & cmbStudi.SelectedIndex + 1
-            d.Connection = Cn
-            d.CommandText = Sql
-            Rs = d.ExecuteReader()
+            Cmd.Connection = Cn
+            Cmd.CommandText = Sql
+            Rs = Cmd.ExecuteReader()
 
             Rs.Read()
 
@@ -87,7 +87,7 @@ Public Class FrmSceltaPratica
             End If
 
             'Crea la directory, se necessario 
-            If CStr(Strings.Right(Rs("DirGestDoc"), 1)) = "\" Then
+            If Strings.Right(Rs("DirGestDoc"), 1) = "\" Then
                 DirMail = Rs("DirGestDoc") & Format(cmbStudi.SelectedIndex + 1, "00") & "-" & Format(NumPrat.ValidateText, "000000") & "\"
             Else
                 DirMail = Rs("DirGestDoc") & "\" & Format(cmbStudi.SelectedIndex + 1, "00") & "-" & Format(NumPrat.ValidateText, "000000") & "\"
@@ -103,14 +103,14 @@ Public Class FrmSceltaPratica
             Rs.Close()
 
             If GestMailSoloOutlook Then
-                DirMail = DirMail & IDMailAllegato.ToString & ".msg"
+                DirMail = DirMail & GuidMail.ToString & ".msg"
                 glbItem.SaveAs(DirMail, Outlook.OlSaveAsType.olMSG)
             Else
-                DirMail = DirMail & IDMailAllegato.ToString
+                DirMail = DirMail & GuidMail.ToString
                 Try
                     glbItem.SaveAs(DirMail & ".htm", Outlook.OlSaveAsType.olHTML)
                 Catch ex As Exception
-                    glbItem.BodyFormat = Outlook.OlBodyFormat.olFormatHTML '2
+                    glbItem.BodyFormat = Outlook.OlBodyFormat.olFormatHTML
                     glbItem.SaveAs(DirMail & ".htm", Outlook.OlSaveAsType.olHTML)
                 End Try
             End If
@@ -119,11 +119,11 @@ Public Class FrmSceltaPratica
                 Case Outlook.OlObjectClass.olMail
                     Sql = "EXECUTE InserisciCorrispondenzaMail " & cmbStudi.SelectedIndex + 1 & ", " & _
                         Fn(NumPrat.ValidateText().ToString(), "Null") & ", " & _
-                        Fc(IDMailAllegato.ToString()) & ", " & _
+                        Fc(GuidMail.ToString()) & ", " & _
                         Fc(glbItem.To) & ", " & _
                         Fc(glbItem.SenderName) & ", " & _
                         Fc(glbItem.Subject) & ", " & _
-                        Fd(CStr(glbItem.ReceivedTime), "Null") & ", " & _
+                        Fd(glbItem.ReceivedTime, "Null") & ", " & _
                         Fc(TxtCommento.Text)
                     If GestMailSoloOutlook Then
                         Sql = Sql & ",1"
@@ -133,11 +133,11 @@ Public Class FrmSceltaPratica
                 Case Outlook.OlObjectClass.olReport, Outlook.OlObjectClass.olAppointment
                     Sql = "EXECUTE InserisciCorrispondenzaMail " & cmbStudi.SelectedIndex + 1 & ", " & _
                         Fn(NumPrat.ValidateText().ToString(), "Null") & ", " & _
-                        Fc(IDMailAllegato.ToString()) & ", " & _
+                        Fc(GuidMail.ToString()) & ", " & _
                         Fc("n.d.") & ", " & _
                         Fc("n.d.") & ", " & _
                         Fc(glbItem.Subject) & ", " & _
-                        Fd(CStr(glbItem.CreationTime), "Null") & ", " & _
+                        Fd(glbItem.CreationTime, "Null") & ", " & _
                         Fc(TxtCommento.Text)
                     If GestMailSoloOutlook Then
                         Sql = Sql & ",1"
@@ -146,36 +146,35 @@ Public Class FrmSceltaPratica
                     End If
             End Select
 
-            d.CommandText = Sql
-            Rs = d.ExecuteReader()
+            Cmd.CommandText = Sql
+            Rs = Cmd.ExecuteReader()
 
             Rs.Read()
             IDMail = Rs("IDMail")
 
             Rs.Close()
 
-            For Each excAttachement As Microsoft.Office.Interop.Outlook.Attachment In glbItem.Attachments
+            For Each ObjAllegatoMail As Microsoft.Office.Interop.Outlook.Attachment In glbItem.Attachments
                 If Not GestMailSoloOutlook Then
-                    'ADDED CONTROL ON MAIL SAVE CURRENT USER PARAMETER
                     Dim DirAllegati As String = IO.Path.GetFullPath(DirMail + "_file\")
-                    Dim FileAllegato As String = IO.Path.GetFullPath(IO.Path.Combine(DirAllegati, IO.Path.GetFileName(excAttachement.FileName)))
+                    Dim FileAllegato As String = IO.Path.GetFullPath(IO.Path.Combine(DirAllegati, IO.Path.GetFileName(ObjAllegatoMail.FileName)))
                     If Not FileAllegato.StartsWith(DirAllegati, StringComparison.OrdinalIgnoreCase) Then
-                        Throw New IO.IOException("Nome allegato non valido: " & excAttachement.FileName)
+                        Throw New IO.IOException("Nome allegato non valido: " & ObjAllegatoMail.FileName)
                     End If
                     IO.Directory.CreateDirectory(DirAllegati)
-                    excAttachement.SaveAsFile(FileAllegato)
+                    ObjAllegatoMail.SaveAsFile(FileAllegato)
                 End If
 
                 Sql = "INSERT INTO CorrispondenzaMailAllegati (CodStudio, CodPrat, IDMail, NomeAllegato, FileSalvato) VALUES "
-                Sql = Sql & "(" & cmbStudi.SelectedIndex + 1 & ", " & Fn(NumPrat.ValidateText().ToString(), "Null") & ", " & Fn(IDMail, "Null") & ", " & Fc(excAttachement.FileName)
+                Sql = Sql & "(" & cmbStudi.SelectedIndex + 1 & ", " & Fn(NumPrat.ValidateText().ToString(), "Null") & ", " & Fn(IDMail, "Null") & ", " & Fc(ObjAllegatoMail.FileName)
                 If Not GestMailSoloOutlook Then
                     Sql = Sql & ",1)"
                 Else
                     Sql = Sql & ",0)"
                 End If
 
-                d.CommandText = Sql
-                d.ExecuteNonQuery()
+                Cmd.CommandText = Sql
+                Cmd.ExecuteNonQuery()
 
             Next
 
@@ -239,7 +238,7 @@ Public Class FrmSceltaPratica
             'Carica l'ultima configurazione usata
             '---------------------------------------------------
             Try
-                CmbConfigurazioni.SelectedIndex = CInt(My.Computer.Registry.GetValue("HKEY_CURRENT_USER\Software\VB and VBA Program Settings\VelvirexLex\Percorsi\", "ConfOutlookUltima", "0"))
+                CmbConfigurazioni.SelectedIndex = My.Computer.Registry.GetValue("HKEY_CURRENT_USER\Software\VB and VBA Program Settings\VelvirexLex\Percorsi\", "ConfOutlookUltima", "0")
             Catch ex As Exception
                 CmbConfigurazioni.SelectedIndex = 0
             End Try
@@ -390,7 +389,7 @@ Public Class FrmSceltaPratica
 
     Private Sub ApriNuovaConnessione(ByVal parServer As String, ByVal parPassword As String, ByVal parDatabase As String)
 
-        Dim d As OdbcCommand = New OdbcCommand
+        Dim Cmd As New OdbcCommand
         Dim Rs As OdbcDataReader
 
         Dim Sql As String
@@ -407,11 +406,11 @@ Public Class FrmSceltaPratica
             Cn.ConnectionString = "Driver={SQL Server};Server=" & parServer & ";Database=" & parDatabase & ";Persist Security Info=True;PWD=" & parPassword & ";UID=" & GetSetting("VelvirexLex", "Percorsi", "UtenteDB", "sa")
             Cn.Open()
 
-            d.Connection = Cn
+            Cmd.Connection = Cn
 
             Sql = "SELECT Codice, Descrizione FROM Studi ORDER BY Codice"
-            d.CommandText = Sql
-            Rs = d.ExecuteReader()
+            Cmd.CommandText = Sql
+            Rs = Cmd.ExecuteReader()
 
             Rs.Read()
 
@@ -426,7 +425,7 @@ Public Class FrmSceltaPratica
             'Visualizzo l'ultimo studio utilizzato
             '--------------------------------------------
             Try
-                cmbStudi.SelectedIndex = CInt(GetSetting("VelvirexLex", "LogIN", "UltimoStudio", "1") - 1)
+                cmbStudi.SelectedIndex = GetSetting("VelvirexLex", "LogIN", "UltimoStudio", "1") - 1
             Catch ex As Exception
                 cmbStudi.SelectedIndex = 0
             End Try
