@@ -329,7 +329,7 @@ Public Class FrmSceltaPratica
         End Try
     End Sub
 
-    Private Sub BtnSalva_Click_1(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnSalva.Click
+    Private Sub BtnSalva_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnSalva.Click
         Collega()
     End Sub
 
