@@ -163,7 +163,6 @@ Module Funzioni
         End If
     End Sub
     Private Sub ApriNuovaConnessione(ByVal parServer As String, ByVal parPassword As String, ByVal parDatabase As String)
-        Dim Com As New OdbcCommand
         Try
             ' ConnectionString cannot be changed while the connection is open, so it is closed
             ' first.

@@ -184,7 +184,7 @@ Module Funzioni
 
 
         Try
-            i = CType(My.Computer.Registry.GetValue(("HKEY_CURRENT_USER\Software\VB and VBA Program Settings\" & "VelvirexLex" & "\" & "Percorsi" & "\"), "ConfOutlookUltima", "0"), Long)
+            i = My.Computer.Registry.GetValue(("HKEY_CURRENT_USER\Software\VB and VBA Program Settings\" & "VelvirexLex" & "\" & "Percorsi" & "\"), "ConfOutlookUltima", "0")
         Catch ex As Exception
             i = 0
         End Try
@@ -193,9 +193,9 @@ Module Funzioni
         ' The stored index is zero-based and the Collection is one-based, so the default "0"
         ' selects the first entry. An index past the last entry throws here, and the caller's Try
         ' shows the error.
-        parServer = CType(col.Item(i).Valori(1), String)
-        parPassword = CType(col.Item(i).Valori(2), String)
-        parDatabase = CType(col.Item(i).Valori(3), String)
+        parServer = col.Item(i).Valori(1)
+        parPassword = col.Item(i).Valori(2)
+        parDatabase = col.Item(i).Valori(3)
 
         ApriNuovaConnessione(parServer, parPassword, parDatabase)
 
@@ -203,7 +203,6 @@ Module Funzioni
 
     Private Sub ApriNuovaConnessione(ByVal parServer As String, ByVal parPassword As String, ByVal parDatabase As String)
 
-        Dim Cmd As New OdbcCommand
         Try
             ' An open OdbcConnection rejects a new ConnectionString, so it is closed first.
             If Cn.State = ConnectionState.Open Then Cn.Close()
@@ -455,7 +454,7 @@ Module Funzioni
         End Function
         Public Valori() As String
         Public Sub New(ByVal NewValue As Object)
-            Valori = CType(NewValue, String())
+            Valori = NewValue
             ' The password is stored protected by FrmConfigurazione.Cifra.
             Valori(2) = FrmConfigurazione.Decifra(Valori(2))
         End Sub
