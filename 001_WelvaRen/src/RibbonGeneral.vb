@@ -136,7 +136,7 @@ Public Class RibbonGeneral
 
         Dim AppOutlook As Outlook.Application = New Outlook.Application()
         Dim ae As Outlook.Explorer
-        Dim selectedItems As Object
+        Dim selectedItem As Object
 
         ae = AppOutlook.ActiveExplorer
 
@@ -146,29 +146,29 @@ Public Class RibbonGeneral
             ' own message and link nothing.
             Select Case ae.Selection.Count
                 Case 0
-                    selectedItems = Nothing
+                    selectedItem = Nothing
                     MsgBox("Nessun oggetto da collegare selezionato", vbExclamation, "VelvirexLex: componente aggiuntivo per outlook 2013")
                 Case 1
                     ' Outlook collections are 1-based, so Item(1) is the single selected object.
-                    selectedItems = ae.Selection.Item(1)
-                    ' selectedItems is Object, so Class is read late-bound. Only mails and
+                    selectedItem = ae.Selection.Item(1)
+                    ' selectedItem is Object, so Class is read late-bound. Only mails and
                     ' delivery reports are linked; any other item class is refused.
-                    Select Case selectedItems.Class
+                    Select Case selectedItem.Class
                         Case Outlook.OlObjectClass.olMail
                             ' Collega reads no argument, so glbItem must be set before each call.
-                            glbItem = selectedItems
+                            glbItem = selectedItem
                             Funzioni.Collega()
                         Case Outlook.OlObjectClass.olReport
-                            glbItem = selectedItems
+                            glbItem = selectedItem
                             Funzioni.Collega()
                         Case Else
                             MsgBox("L'oggetto selezionato non è di un tipo collegabile con VelvirexLex", vbExclamation, "VelvirexLex: componente aggiuntivo per outlook 2013")
-                            selectedItems = Nothing
+                            selectedItem = Nothing
                     End Select
 
 
                 Case Else
-                    selectedItems = Nothing
+                    selectedItem = Nothing
                     MsgBox("Selezionare 1 solo oggetto da collegare", vbExclamation, "VelvirexLex: componente aggiuntivo per outlook 2013")
 
             End Select
