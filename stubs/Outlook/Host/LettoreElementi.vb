@@ -30,7 +30,7 @@ Friend Module LettoreElementi
     Function Appuntamento(ByVal percorso As String) As Object
         Dim r As New Ol.AppointmentItem
         Dim testo = IO.File.ReadAllText(percorso).Replace(vbCrLf, vbLf).Replace(vbLf & " ", "").Replace(vbLf & vbTab, "")
-        For Each riga In testo.Split(ChrW(10))
+        For Each riga In testo.Split(ControlChars.Lf)
             Dim i = riga.IndexOf(":"c)
             If i < 0 Then Continue For
             Dim nome = riga.Substring(0, i).Split(";"c)(0).ToUpperInvariant()
